@@ -20,9 +20,9 @@ Public Class ProfileTests
             .Credits = {Person(Of clsCrewMember)("Dunn"), Person(Of clsCrewMember)("Eyre")}}
     End Function
 
-    Private Shared Function Check(name As String, comp As modCommon.eComparison, value As Object, Optional profile As clsProfile = Nothing) As Boolean
+    Private Shared Function Check(name As String, comp As modCommon.eComparison, value As Object) As Boolean
         Dim slate As New ucSelectionSlate With {.ObjectName = name, .ComparisonType = comp, .ComparisonValue = value}
-        Return slate.CheckCriterion(If(profile, NewProfile()))
+        Return slate.CheckCriterion(NewProfile())
     End Function
 
     <Fact>
