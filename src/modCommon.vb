@@ -473,8 +473,6 @@ Public Module modCommon
                             l_windowElement.Visibility = Windows.Visibility.Hidden
                             l_windowElement.Visibility = Windows.Visibility.Visible
                         End If
-                        With TypeName(l_windowElement)
-                        End With
                         ' Recursion continues into every UIElement child, including those that
                         ' were not toggled. A visible element inside a hidden one is therefore
                         ' still refreshed.
