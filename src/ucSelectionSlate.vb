@@ -44,7 +44,7 @@ Public Class ucSelectionSlate
             ' find the base object
             If IsArray(baseObject) Then
                 ' this is a repeating detail object 
-                Dim pArray As Object() = CType(baseObject, Array)
+                Dim pArray As Object() = baseObject
 
                 ' start with detail object
                 If pArray.Length > 0 Then
